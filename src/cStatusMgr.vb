@@ -144,7 +144,7 @@ Public Class cStatusMgr
         Dim market As defs.cMarketInfo = defs.Markets(cmd.marketplace)
 
         'https://wsdl.lengow.com/wsdl/marketplace/idFlux/idCommandeMarketplace
-        theUrl = String.Format("https://wsdl.lengow.com/wsdl/{0}/{1}/{2}/", market.marketURL, cmd.idFlux, cmd.cmdId)
+        theUrl = String.Format(My.Settings.LengowUrl, market.marketURL, cmd.idFlux, cmd.cmdId)
 
         Select Case cmd.marketplace
             Case defs.MarketEnum.LaRedoute
@@ -268,7 +268,7 @@ Public Class cStatusMgr
         Dim theUrl As String
 
         'https://wsdl.lengow.com/wsdl/marketplace/idFlux/idCommandeMarketplace
-        theUrl = String.Format("https://wsdl.lengow.com/wsdl/{0}/{1}/{2}/", market.marketURL, idFlux, idCmd)
+        theUrl = String.Format(My.Settings.LengowUrl, market.marketURL, idFlux, idCmd)
 
         Select Case market.marketId
             Case defs.MarketEnum.LaRedoute, defs.MarketEnum.cDiscount, defs.MarketEnum.Amazon, defs.MarketEnum.RueDuCommerce, defs.MarketEnum.PriceMinister
