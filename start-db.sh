@@ -8,9 +8,8 @@ RUN="$PWD/.run"; SOCK="$RUN/mysqld.sock"; PORT="${DETAIL_DB_PORT:-3307}"
 sql() { mariadb --socket="$SOCK" -uroot "$@"; }
 mkdir -p "$RUN"
 if ! mariadb-admin --socket="$SOCK" -uroot ping >/dev/null 2>&1; then
-  AS=(); [ "$(id -u)" = 0 ] && AS=(--user=mysql) && chown -R mysql "$RUN"
-  [ -d "$RUN/data/mysql" ] || mariadb-install-db "${AS[@]}" --datadir="$RUN/data" --auth-root-authentication-method=socket >"$RUN/install.log"
-  mariadbd "${AS[@]}" --datadir="$RUN/data" --socket="$SOCK" --port="$PORT" --bind-address=127.0.0.1 \
+  [ -d "$RUN/data/mysql" ] || mariadb-install-db --user="$(id -un)" --datadir="$RUN/data" --auth-root-authentication-method=socket >"$RUN/install.log"
+  mariadbd --user="$(id -un)" --datadir="$RUN/data" --socket="$SOCK" --port="$PORT" --bind-address=127.0.0.1 \
     --pid-file="$RUN/mysqld.pid" >"$RUN/mysqld.log" 2>&1 &
   for _ in $(seq 60); do mariadb-admin --socket="$SOCK" -uroot ping >/dev/null 2>&1 && break; sleep 1; done
 fi
