@@ -392,7 +392,7 @@ Public Class TicketReglement
             If (Me._date.Equals(value) = false) Then
                 Me.SendPropertyChanging
                 Me._date = value
-                Me.SendPropertyChanged("[date]")
+                Me.SendPropertyChanged("date")
             End If
         End Set
     End Property

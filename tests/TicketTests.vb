@@ -20,14 +20,22 @@ Public Class TicketTests
         Dim heure As Date = Date.Now
         Using dc As New dcLengowDataContext(defs.cxString)
             dc.ExecuteCommand("DELETE FROM [dbo].[TypeRemise] WHERE [id] = {0}", 7)
-            Dim caisse As New Caisse With {.idMag = defs.cstIdMag, .[date] = Date.Today, .fondCaisse = 150D}
+            Dim caisse As New Caisse With {.idMag = defs.cstIdMag, .fondCaisse = 150D}
+            Dim reglement As New TicketReglement With {.libelle = "Lengow", .idTypeRegl = 9, .montant = 39.8D}
+            ' A form bound to the date hears its change under the property's own name.
+            Dim changed As New List(Of String)
+            AddHandler caisse.PropertyChanged, Sub(s, e) changed.Add(e.PropertyName)
+            AddHandler reglement.PropertyChanged, Sub(s, e) changed.Add(e.PropertyName)
+            caisse.[date] = Date.Today
+            reglement.[date] = Date.Today
+            Assert.Equal({"date", "date"}, changed.ToArray())
             Dim ticket As New Ticket With {.idVendeur = 3, .montant = 39.805D, .nomClient = "Lengow", .heure = heure}
             Dim remise As New TypeRemise With {.id = 7, .nom = "Marketplace", .visible = True}
             caisse.Ticket.Add(ticket)
             Dim first As TicketLigne = NewLine(ticket, New Article(), 1D)
             first.TypeRemise = remise
             NewLine(ticket, New Article(), 2D)
-            ticket.TicketReglements.Add(New TicketReglement With {.libelle = "Lengow", .idTypeRegl = 9, .montant = 39.8D})
+            ticket.TicketReglements.Add(reglement)
             ticket.MS_TicketCmdInfo = New MS_TicketCmdInfo With {.cmdId = cmdId, .marketplace = defs.MarketEnum.Amazon, .status = defs.StatusEnum.ToCreate, .idFlux = "55"}
 
             ' Both sides of each link are kept in step before anything is stored.
