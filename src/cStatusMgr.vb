@@ -288,16 +288,16 @@ Public Class cStatusMgr
         ' Lancement du traitement avec récupération du résultats
         Try
             Dim xPage As XDocument
-            Dim test As IEnumerable(Of XElement)
+            Dim errorElements As IEnumerable(Of XElement)
             Dim theStatus As String
 
             xPage = XDocument.Load(theUrl)
 
             ' Searches descendants at any depth. The Value extension returns the first match's
             ' text, or Nothing when there is no error element.
-            test = xPage...<error>
-            If (Not test.Value Is Nothing) Then
-                result = "Erreur: " & test.Value
+            errorElements = xPage...<error>
+            If (Not errorElements.Value Is Nothing) Then
+                result = "Erreur: " & errorElements.Value
                 Return False
             End If
 
