@@ -3,7 +3,7 @@ Imports Xunit
 
 ''' <summary>
 ''' Order statuses sent to the marketplaces through the Lengow web service stand-in, which the
-''' README's test command starts at the address of App.config (jobs 6, 7).
+''' README's test command starts at the address of App.config.
 ''' </summary>
 Public Class MarketStatusTests
 

@@ -1,6 +1,6 @@
 Imports Xunit
 
-''' <summary>Start-up, the lookups and the options kept in dbo.MS_Options (jobs 1, 2, 4, 12).</summary>
+''' <summary>Start-up, the lookups and the options kept in dbo.MS_Options.</summary>
 Public Class OptionsTests
 
     Public Sub New()

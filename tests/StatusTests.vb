@@ -2,7 +2,7 @@ Imports System.Globalization
 Imports System.Threading
 Imports Xunit
 
-''' <summary>Amounts, status texts and the status kept on a stored order (jobs 3, 5, 8).</summary>
+''' <summary>Amounts, status texts and the status kept on a stored order.</summary>
 Public Class StatusTests
 
     <Fact>

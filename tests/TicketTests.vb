@@ -1,6 +1,6 @@
 Imports Xunit
 
-''' <summary>Orders kept as tickets, the stock they move and the product catalogue (jobs 9, 10, 11).</summary>
+''' <summary>Orders kept as tickets, the stock they move and the product catalogue.</summary>
 Public Class TicketTests
 
     Public Sub New()

@@ -1,5 +1,5 @@
 ' Part of the SQL Server stand-in (see SqlCeConnection.vb): a command that takes the SQL Server
-' statements LINQ to SQL sends for this project's jobs, turns them into MariaDB's and runs them
+' statements LINQ to SQL sends for this project, turns them into MariaDB's and runs them
 ' through MySqlConnector. Values are sent as SQL Server keeps them (DATETIME to the millisecond
 ' here, DECIMAL at the parameter's scale), so that the old values an UPDATE compares still match.
 Imports System.Data
