@@ -34,9 +34,9 @@ Public Class Ticket
     Public Sub New()
         MyBase.New
         Me._TicketReglements = New Global.System.Data.Linq.EntitySet(Of TicketReglement)(AddressOf Me.attach_TicketReglements, AddressOf Me.detach_TicketReglements)
-        Me._MS_TicketCmdInfo = CType(Nothing,Global.System.Data.Linq.EntityRef(Of MS_TicketCmdInfo))
+        Me._MS_TicketCmdInfo = Nothing
         Me._TicketLignes = New Global.System.Data.Linq.EntitySet(Of TicketLigne)(AddressOf Me.attach_TicketLignes, AddressOf Me.detach_TicketLignes)
-        Me._Caisse = CType(Nothing,Global.System.Data.Linq.EntityRef(Of Caisse))
+        Me._Caisse = Nothing
     End Sub
     
     <Global.System.Data.Linq.Mapping.ColumnAttribute(Storage:="_id", AutoSync:=Global.System.Data.Linq.Mapping.AutoSync.OnInsert, DbType:="Int NOT NULL IDENTITY", IsPrimaryKey:=true, IsDbGenerated:=true)>  _
@@ -221,7 +221,7 @@ Public Class Ticket
                     value.Ticket.Add(Me)
                     Me._idCaisse = value.id
                 Else
-                    Me._idCaisse = CType(Nothing,Integer)
+                    Me._idCaisse = 0
                 End If
                 Me.SendPropertyChanged("Caisse")
             End If
@@ -289,7 +289,7 @@ Public Class TicketReglement
     
     Public Sub New()
         MyBase.New
-        Me._Ticket = CType(Nothing,Global.System.Data.Linq.EntityRef(Of Ticket))
+        Me._Ticket = Nothing
     End Sub
     
     <Global.System.Data.Linq.Mapping.ColumnAttribute(Storage:="_id", AutoSync:=Global.System.Data.Linq.Mapping.AutoSync.OnInsert, DbType:="BigInt NOT NULL IDENTITY", IsPrimaryKey:=true, IsDbGenerated:=true)>  _
@@ -416,7 +416,7 @@ Public Class TicketReglement
                     value.TicketReglements.Add(Me)
                     Me._idTicket = value.id
                 Else
-                    Me._idTicket = CType(Nothing,Integer)
+                    Me._idTicket = 0
                 End If
                 Me.SendPropertyChanged("Ticket")
             End If

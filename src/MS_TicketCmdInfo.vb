@@ -170,8 +170,8 @@ Public Class MS_TicketCmdInfo
                     ' listeners get only the "Ticket" change.
                     Me._idTicket = value.id
                 Else
-                    ' Nothing converts to 0 for an Integer, so an unlinked row carries idTicket 0.
-                    Me._idTicket = CType(Nothing,Integer)
+                    ' An unlinked row carries idTicket 0.
+                    Me._idTicket = 0
                 End If
                 Me.SendPropertyChanged("Ticket")
             End If

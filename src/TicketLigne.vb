@@ -243,8 +243,8 @@ Public Class TicketLigne
                     value.TicketLignes.Add(Me)
                     Me._idArticle = value.id
                 Else
-                    ' Nothing converts to 0 for a Long, so a detached line carries idArticle 0.
-                    Me._idArticle = CType(Nothing,Long)
+                    ' A detached line carries idArticle 0.
+                    Me._idArticle = 0
                 End If
                 Me.SendPropertyChanged("Article")
             End If
@@ -275,9 +275,9 @@ Public Class TicketLigne
                     value.TicketLignes.Add(Me)
                     Me._idTicket = value.id
                 Else
-                    ' Nothing becomes 0 here; with DeleteOnNull the line is deleted on submit
+                    ' The key becomes 0 here; with DeleteOnNull the line is deleted on submit
                     ' rather than saved with ticket 0.
-                    Me._idTicket = CType(Nothing,Integer)
+                    Me._idTicket = 0
                 End If
                 Me.SendPropertyChanged("Ticket")
             End If
@@ -305,7 +305,7 @@ Public Class TicketLigne
                 Else
                     ' Unlike idTicket and idArticle, this optional key becomes Nothing, so a line
                     ' without a discount type stores NULL.
-                    Me._idTypeRemise = CType(Nothing, System.Nullable(Of Short))
+                    Me._idTypeRemise = Nothing
                 End If
                 Me.SendPropertyChanged("TypeRemise")
             End If

@@ -274,7 +274,7 @@ Public Class MS_Model
                 Else
                     ' The column is Int NOT NULL, so clearing the association leaves the key at 0
                     ' rather than a database null.
-                    Me._idMod = CType(Nothing,Integer)
+                    Me._idMod = 0
                 End If
                 Me.SendPropertyChanged("Model")
             End If
@@ -302,7 +302,7 @@ Public Class MS_Model
                     value.MS_Models.Add(Me)
                     Me._idMatiere = value.id
                 Else
-                    Me._idMatiere = CType(Nothing,Integer)
+                    Me._idMatiere = 0
                 End If
                 Me.SendPropertyChanged("MS_Matiere")
             End If
